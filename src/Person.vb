@@ -1,0 +1,96 @@
+Option Strict On
+
+Friend Class Person
+
+#Region "Vars..."
+    Private iMum As Integer
+    Private iDad As Integer
+    Private iMe As Integer
+    Private c As Collection
+    Dim skeys As String = ":"
+#End Region
+
+
+#Region "Properties..."
+    Friend ReadOnly Property Mum() As Integer
+        Get
+            Mum = iMum
+        End Get
+    End Property
+
+    Friend ReadOnly Property Dad() As Integer
+        Get
+            Dad = iDad
+        End Get
+    End Property
+
+    Friend ReadOnly Property Self() As Integer
+        Get
+            Self = iMe
+        End Get
+    End Property
+
+#End Region
+
+#Region "Methods..."
+    Public Sub New(ByVal Person As String)
+        Try
+            Const bc As Char = " "c
+            Dim aPerson() As String = Person.Split(bc)
+
+            ' Needs at least three fields (self, sire, dam); extra fields are ignored.
+            If aPerson.GetUpperBound(0) >= 2 Then
+                iMe = CInt(aPerson(0))
+                iDad = CInt(aPerson(1))
+                iMum = CInt(aPerson(2))
+                c = New Collection
+            End If
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+    Friend Sub AddPath(ByVal Path As String)
+
+        ' Each stored path is wrapped in colons in skeys, so matching ":path:" skips exact
+        ' duplicates only, not paths that merely contain another.
+        If Me.skeys.IndexOf(":" & Path & ":") = -1 Then
+            Me.c.Add(Path)
+            Me.skeys = Me.skeys & Path & ":"
+        End If
+
+    End Sub
+
+    Friend ReadOnly Property PathCount() As Integer
+        Get
+            Return c.Count
+        End Get
+    End Property
+
+    Friend Sub Clear()
+        c = New Collection
+        Me.skeys = ":"
+    End Sub
+
+    Friend Function AllPaths(ByVal PathsToo As String) As String
+
+        Dim s As String
+        Dim se As String = ""
+        For Each s In Me.c
+            ' Keeps only paths whose text after the last colon is "[PathsToo]".
+            If s.Substring(s.LastIndexOf(":") + 1) = "[" & PathsToo & "]" Then
+                se &= "#" & s
+            End If
+        Next
+
+        If se = "" Then
+            AllPaths = ""
+        Else
+            ' Drops the leading "#", e.g. "#a#b" becomes "a#b".
+            AllPaths = se.Substring(1)
+        End If
+
+    End Function
+#End Region
+
+End Class
