@@ -24,9 +24,9 @@ Friend Class Person
         End Get
     End Property
 
-    Friend ReadOnly Property Self() As Integer
+    Friend ReadOnly Property Index() As Integer
         Get
-            Self = iMe
+            Index = iMe
         End Get
     End Property
 
