@@ -838,13 +838,13 @@ Public Class Form1
 
             ' Keeps the folder of the chosen file. Every .txt file in that folder is processed,
             ' including the chosen one.
-            fine = fine.Substring(0, fine.LastIndexOf("\"))
+            fine = fine.Substring(0, fine.LastIndexOf(IO.Path.DirectorySeparatorChar))
             Dim sw As IO.StreamWriter
             Try
 
                 ' This overwrites any results.xls already in the folder. The contents are
                 ' tab-separated text. If the file cannot be created, no pedigree is read.
-                sw = New IO.StreamWriter(fine & "\results.xls")
+                sw = New IO.StreamWriter(IO.Path.Combine(fine, "results.xls"))
 
             Catch ex As Exception
 
@@ -1150,7 +1150,7 @@ Public Class Form1
 
             ' Keeps only the file name. Replace is case-sensitive, so only a lower-case ".txt" is
             ' removed.
-            f = f.Substring(f.LastIndexOf("\") + 1).Replace(".txt", "")
+            f = f.Substring(f.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1).Replace(".txt", "")
 
         Catch ex As Exception
 

@@ -27,6 +27,13 @@ Public Class Form1Tests
         Return form.txtResults.Text
     End Function
 
+    Private Function Batch(ByVal form As Form1, ByVal file As String) As String
+        Using New Dialogs(file)
+            form.btnBatch.PerformClick()
+        End Using
+        Return IO.File.ReadAllText(IO.Path.Combine(folder, "results.xls"))
+    End Function
+
     <Fact> Sub StartOpensTheMainWindow()
         Dim groups As String = ""
         Dim look As EventHandler = Sub(sender, e)
@@ -91,6 +98,30 @@ Public Class Form1Tests
             Load(form, Written("circular", "1 2 3", "2 1 3", "3 0 0", "4 0 0", "5 3 4"))
             Assert.StartsWith("their seems to be a circular path in the pedigree", Choose(form, 1))
             Assert.Equal("This person is not consanguinious within this pedigree", Choose(form, 5))
+        End Using
+    End Sub
+
+    <Fact> Sub BatchWritesResultsForEveryPedigreeInTheFolder()
+        Using form As New Form1
+            form.Show()
+            Dim complex As String = Saved(form.miComplex, "complex")
+            Written("plain", "1 0 0", "2 0 0", "3 1 2")
+            Written("bad", "1 0 0", "2 1 9")
+            Dim results As String = Batch(form, complex)
+            Assert.Equal(3, results.Split({"Pedigree size: "}, StringSplitOptions.None).Length - 1)
+            Assert.Contains("Pedigree " & complex & vbTab & "Pedigree size: 17", results)
+            Assert.Contains(vbLf & "17 (15/16)" & vbTab & "0.0625" & vbTab & "0.125" & vbTab & "0.25", results)
+            Assert.Contains("File not analysed because of these problems found in this pedigree The mother of 2 is not in the pedigree.", results)
+        End Using
+    End Sub
+
+    <Fact> Sub VerboseBatchWritesEachPersonWithTheirParents()
+        Using form As New Form1
+            form.Show()
+            form.chkVerbose.Checked = True
+            Dim row As String = Batch(form, Saved(form.miComplex, "complex")).Split({vbCrLf}, StringSplitOptions.None).Single(Function(r) r.StartsWith("complex" & vbTab & "17" & vbTab))
+            Assert.StartsWith("complex" & vbTab & "17" & vbTab & "0.0625" & vbTab & "0.125" & vbTab & "0.25" & vbTab & "15" & vbTab, row)
+            Assert.Contains(vbTab & "16" & vbTab, row)
         End Using
     End Sub
 
