@@ -838,7 +838,7 @@ Public Class Form1
 
             ' Keeps the folder of the chosen file. Every .txt file in that folder is processed,
             ' including the chosen one.
-            fine = fine.Substring(0, fine.LastIndexOf(IO.Path.DirectorySeparatorChar))
+            fine = IO.Path.GetDirectoryName(fine)
             Dim sw As IO.StreamWriter
             Try
 
@@ -1150,7 +1150,7 @@ Public Class Form1
 
             ' Keeps only the file name. Replace is case-sensitive, so only a lower-case ".txt" is
             ' removed.
-            f = f.Substring(f.LastIndexOf(IO.Path.DirectorySeparatorChar) + 1).Replace(".txt", "")
+            f = IO.Path.GetFileName(f).Replace(".txt", "")
 
         Catch ex As Exception
 
