@@ -14,7 +14,7 @@ Public Class Form1
     ''' cP holds Person objects keyed by their index as a string. cH holds the path strings from the
     ''' last LookBack run. Both are shared by Calculate and QuiteCalculate.
     ''' </summary>
-    Dim cP, cH As Collection
+    Dim cP As New Collection, cH As Collection
     ''' <summary>
     ''' Collects circular-path messages. It must be cleared before each LookBack run, because any
     ''' text left in it stops the calculation.
@@ -286,7 +286,7 @@ Public Class Form1
     Private Function DecimalToFraction(ByVal dec As Double, ByVal precision As Integer) As String
 
         Try
-            Dim a() As String = dec.ToString().Split(".")
+            Dim a() As String = dec.ToString(Globalization.CultureInfo.InvariantCulture).Split(".")
 
             If precision = 0 OrElse precision > 18 Then precision = 18
 
@@ -800,7 +800,7 @@ Public Class Form1
 
                     e = MsgBox("Could not find file, do you want to select another file?", MsgBoxStyle.YesNoCancel, "File exists.")
                     If e = MsgBoxResult.Yes Then
-                        Return FileString(FileJob.SaveAs, title, extension)
+                        Return FileString(FileJob.Open, title, extension)
                     ElseIf e = MsgBoxResult.No Then
                         Return "Cancel"
                     ElseIf e = MsgBoxResult.Cancel Then
@@ -868,8 +868,8 @@ Public Class Form1
                     Try
 
 
-                        sr = New IO.StreamReader(file)
                         cP = New Collection
+                        sr = New IO.StreamReader(file)
                         Dim row As String
                         Dim Node As Person
                         Do While sr.Peek > 0

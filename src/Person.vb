@@ -7,7 +7,7 @@ Friend Class Person
     Private iDad As Integer
     Private iMe As Integer
     Private c As Collection
-    Dim skeys As String = ":"
+    Dim skeys As String = "#"
 #End Region
 
 
@@ -52,11 +52,11 @@ Friend Class Person
 
     Friend Sub AddPath(ByVal Path As String)
 
-        ' Each stored path is wrapped in colons in skeys, so matching ":path:" skips exact
-        ' duplicates only, not paths that merely contain another.
-        If Me.skeys.IndexOf(":" & Path & ":") = -1 Then
+        ' Each stored path is wrapped in "#", which no path holds, in skeys, so matching
+        ' "#path#" skips exact duplicates only, not the colon-joined tail of a longer path.
+        If Me.skeys.IndexOf("#" & Path & "#") = -1 Then
             Me.c.Add(Path)
-            Me.skeys = Me.skeys & Path & ":"
+            Me.skeys = Me.skeys & Path & "#"
         End If
 
     End Sub
@@ -69,7 +69,7 @@ Friend Class Person
 
     Friend Sub Clear()
         c = New Collection
-        Me.skeys = ":"
+        Me.skeys = "#"
     End Sub
 
     Friend Function AllPaths(ByVal PathsToo As String) As String

@@ -83,12 +83,24 @@ Public Class Form1Tests
             Assert.Contains("Total p for 1 is 5/256 (0.01953125)", results)
             Assert.Contains("Total p for 4 is 3/256 (0.01171875)", results)
             Assert.EndsWith("p = 1/16, 0.0625" & vbCrLf & "F = 1/8, 0.125" & vbCrLf & "R = 1/4, 0.25", results)
+            Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+            Try
+                Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+                Assert.Contains("p = 1/32, 0,03125", Choose(form, 15))
+            Finally
+                Threading.Thread.CurrentThread.CurrentCulture = culture
+            End Try
         End Using
     End Sub
 
     <Fact> Sub SelectReportsPedigreeErrors()
         Using form As New Form1
             form.Show()
+            Dim locked As String = Written("locked", "1 0 0")
+            Using New IO.FileStream(locked, IO.FileMode.Open, IO.FileAccess.ReadWrite, IO.FileShare.None)
+                Load(form, locked, "OK")
+            End Using
+            Assert.Empty(form.cboperson.Items)
             Load(form, Written("parents", "1 0 0", "2 1 0", "3 1 9"))
             Assert.Contains("Both of 2 parents must be either in the pedigree or set to '0' and '0'", form.txtResults.Text)
             Assert.Contains("The mother of 3 is not in the pedigree", form.txtResults.Text)
