@@ -413,10 +413,9 @@ Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Only miSiblings is wired to this handler. Every sample row is "index father mother". Person
-    ''' 5 is the child of full siblings 3 and 4.
+    ''' Every sample row is "index father mother". Person 5 is the child of full siblings 3 and 4.
     ''' </summary>
-    Private Sub mi_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miSiblings.Click
+    Private Sub miSiblings_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles miSiblings.Click
 
         Dim fine As String
         fine = FileString(FileJob.SaveAs, "Select the ped file", "*.txt|*.txt")
