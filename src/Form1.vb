@@ -169,7 +169,6 @@ Public Class Form1
         ' with their own index.
         For Each A In cP
             A.Clear()
-            Dim i As Integer = 0
             ' The trailing colon stops "1:" from matching entries that start with "12:".
             ikey = A.Index.ToString & ":"
             For Each item As String In cH
@@ -304,7 +303,6 @@ Public Class Form1
             numerator = n
             denominator = pow
 
-            temp = 0
             ' Euclid's algorithm: when the loop ends, numerator holds the GCD of n and pow.
             While (denominator <> 0)
                 temp = denominator
@@ -392,9 +390,7 @@ Public Class Form1
             End If
         Next
 
-        Dim out As String = String.Concat(NameParts)
-
-        Return out
+        Return String.Concat(NameParts)
 
     End Function
 
@@ -1050,7 +1046,6 @@ Public Class Form1
 
         For Each A In cP
             A.Clear()
-            Dim i As Integer = 0
             ikey = A.Index.ToString & ":"
             For Each item As String In cH
                 If item.IndexOf(ikey) = 0 Then A.AddPath(item)
@@ -1059,12 +1054,11 @@ Public Class Form1
         Next
 
         Dim com As String = ""
-        Dim path As String = index
 
         For Each A In cP
             If A.PathCount > 1 Then
 
-                Dim Partresult As String = A.AllPaths(path)
+                Dim Partresult As String = A.AllPaths(index)
 
                 If Partresult <> "" Then
 
