@@ -753,7 +753,7 @@ Public Class Form1
                 With fileSaveToAs
                     ' Unlike SaveAs, this branch never asks before overwriting an existing file.
                     .CheckFileExists = False : .ValidateNames = False
-                    .AddExtension = True : .ShowHelp = False : .AddExtension = True
+                    .AddExtension = True : .ShowHelp = False
                     .Title = title
                     .Filter = extension
                     .ShowDialog()
