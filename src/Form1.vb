@@ -1165,7 +1165,7 @@ Public Class Form1
 
                 A = cP.Item(Index)
 
-                OutString &= f & vbTab & CType(stores.Item(Index), String) & vbTab & CType(stores.Item(A.Dad.ToString), String) & vbTab & CType(stores.Item(A.Mum.ToString), String) & vbCrLf
+                OutString &= f & vbTab & stores.Item(Index) & vbTab & stores.Item(A.Dad.ToString) & vbTab & stores.Item(A.Mum.ToString) & vbCrLf
 
             Next
 
