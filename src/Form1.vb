@@ -227,7 +227,7 @@ Public Class Form1
             ' index.
             Dim FinalResults() As String = com.Substring(1).Split("#")
             Dim startPoint As String = FinalResults(0).Substring(0, FinalResults(0).IndexOf(":"))
-            Dim decimal1 As Double
+            Dim p As Double
 
             For i As Integer = 0 To FinalResults.GetUpperBound(0)
 
@@ -235,19 +235,19 @@ Public Class Form1
                 ' colon, so a person shared by both routes counts once. For example,
                 ' "1:6:11:15:[17]:16:13:7:1" has 8 colons, giving 0.5^(8-2)*0.25 = 1/256.
                 ' "1:7:12:15:[17]:16:13(7):1" has 7 colons, giving 1/128.
-                decimal1 = 0.5 ^ (FinalResults(i).Length - FinalResults(i).Replace(":", "").Length - 2) * 0.25
+                p = 0.5 ^ (FinalResults(i).Length - FinalResults(i).Replace(":", "").Length - 2) * 0.25
                 ' A is the common ancestor of this line. Only lines whose ancestor has no father
                 ' are added to fsum, so the final p counts founders only.
                 A = cP(FinalResults(i).Substring(0, FinalResults(i).IndexOf(":")))
-                If A.Dad = 0 Then fsum += decimal1
+                If A.Dad = 0 Then fsum += p
 
                 ' A change of ancestor closes the previous group: its total is printed, and the
                 ' running total restarts with this line.
                 If startPoint = FinalResults(i).Substring(0, FinalResults(i).IndexOf(":")) Then
-                    PTotal += decimal1
+                    PTotal += p
                 Else
                     txtResults.Text &= vbTab & "Total p for " & startPoint & " is " & DecimalToFraction(PTotal, FractionsDepth) & " (" & PTotal.ToString() & ")" & Partlabel & vbCrLf & vbCrLf
-                    PTotal = decimal1
+                    PTotal = p
                     startPoint = FinalResults(i).Substring(0, FinalResults(i).IndexOf(":"))
                     If A.Dad = 0 Then
                         Partlabel = ""
@@ -255,7 +255,7 @@ Public Class Form1
                         Partlabel = vbCrLf & vbTab & "(This person is not a founder and so not included in the final 'P', 'F' or 'R' scores)"
                     End If
                 End If
-                txtResults.Text &= FinalResults(i) & ", " & DecimalToFraction(decimal1, FractionsDepth) & " (" & decimal1.ToString() & ")" & vbCrLf
+                txtResults.Text &= FinalResults(i) & ", " & DecimalToFraction(p, FractionsDepth) & " (" & p.ToString() & ")" & vbCrLf
             Next
 
             txtResults.Text &= vbTab & "Total p for " & startPoint & " is " & DecimalToFraction(PTotal, FractionsDepth) & " (" & PTotal.ToString() & ")" & Partlabel & vbCrLf & vbCrLf
@@ -1088,7 +1088,7 @@ Public Class Form1
 
             Dim FinalResults() As String = com.Substring(1).Split("#")
             Dim startPoint As String = FinalResults(0).Substring(0, FinalResults(0).IndexOf(":"))
-            Dim decimal1 As Double
+            Dim p As Double
 
             Dim PTotal As Double
 
@@ -1096,8 +1096,8 @@ Public Class Form1
 
                 ' Uses the same colon-count formula as Calculate. Every line is summed, because
                 ' with AllPeople False every ancestor ends a path.
-                decimal1 = 0.5 ^ (FinalResults(i).Length - FinalResults(i).Replace(":", "").Length - 2) * 0.25
-                PTotal += decimal1
+                p = 0.5 ^ (FinalResults(i).Length - FinalResults(i).Replace(":", "").Length - 2) * 0.25
+                PTotal += p
 
             Next
 
