@@ -6,7 +6,7 @@ Friend Class Person
     Private iMum As Integer
     Private iDad As Integer
     Private iMe As Integer
-    Private c As Collection
+    Private paths As Collection
     Dim skeys As String = "#"
 #End Region
 
@@ -33,17 +33,17 @@ Friend Class Person
 #End Region
 
 #Region "Methods..."
-    Public Sub New(ByVal Person As String)
+    Public Sub New(ByVal row As String)
         Try
             Const bc As Char = " "c
-            Dim aPerson() As String = Person.Split(bc)
+            Dim aPerson() As String = row.Split(bc)
 
             ' Needs at least three fields (self, sire, dam); extra fields are ignored.
             If aPerson.GetUpperBound(0) >= 2 Then
                 iMe = CInt(aPerson(0))
                 iDad = CInt(aPerson(1))
                 iMum = CInt(aPerson(2))
-                c = New Collection
+                paths = New Collection
             End If
         Catch ex As Exception
 
@@ -55,7 +55,7 @@ Friend Class Person
         ' Each stored path is wrapped in "#", which no path holds, in skeys, so matching
         ' "#path#" skips exact duplicates only, not the colon-joined tail of a longer path.
         If Me.skeys.IndexOf("#" & Path & "#") = -1 Then
-            Me.c.Add(Path)
+            Me.paths.Add(Path)
             Me.skeys = Me.skeys & Path & "#"
         End If
 
@@ -63,12 +63,12 @@ Friend Class Person
 
     Friend ReadOnly Property PathCount() As Integer
         Get
-            Return c.Count
+            Return paths.Count
         End Get
     End Property
 
     Friend Sub Clear()
-        c = New Collection
+        paths = New Collection
         Me.skeys = "#"
     End Sub
 
@@ -76,7 +76,7 @@ Friend Class Person
 
         Dim s As String
         Dim se As String = ""
-        For Each s In Me.c
+        For Each s In Me.paths
             ' Keeps only paths whose text after the last colon is "[PathsToo]".
             If s.Substring(s.LastIndexOf(":") + 1) = "[" & PathsToo & "]" Then
                 se &= "#" & s
