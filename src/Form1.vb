@@ -1125,11 +1125,11 @@ Public Class Form1
 
         For Each A In cP
 
-            Dim c As String = QuiteCalculate(A.Index.ToString)
-            If c = "bad pedigree" Then
+            Dim result As String = QuiteCalculate(A.Index.ToString)
+            If result = "bad pedigree" Then
                 stores.Add(A.Index.ToString & vbTab & "error" & vbTab & "error" & vbTab & "error", A.Index.ToString)
-            ElseIf c <> "" Then
-                stores.Add(A.Index.ToString & c, A.Index.ToString)
+            ElseIf result <> "" Then
+                stores.Add(A.Index.ToString & result, A.Index.ToString)
                 ' vIndex lists only the consanguineous people, in the form ":a:b:". This is the
                 ' same colon-wrapped scheme used by keytest.
                 vIndex &= A.Index.ToString & ":"
