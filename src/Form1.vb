@@ -285,19 +285,19 @@ Public Class Form1
     Private Function DecimalToFraction(ByVal dec As Double, ByVal precision As Integer) As String
 
         Try
-            Dim a() As String = dec.ToString(Globalization.CultureInfo.InvariantCulture).Split(".")
+            Dim parts() As String = dec.ToString(Globalization.CultureInfo.InvariantCulture).Split(".")
 
             If precision = 0 OrElse precision > 18 Then precision = 18
 
             ' The digits are padded and then cut to precision, and the padding spaces are trimmed
             ' off again. Only the first precision digits are used.
-            a(1) = a(1).PadRight(precision).Substring(0, precision).Trim
+            parts(1) = parts(1).PadRight(precision).Substring(0, precision).Trim
             Dim pow As Long, n As Long
             ' When every kept digit is zero, only the whole-number part is returned.
-            If CLng(a(1)) = 0 Then Return a(0)
+            If CLng(parts(1)) = 0 Then Return parts(0)
 
-            pow = CLng(10 ^ (a(1).Length))
-            n = CLng(a(1))
+            pow = CLng(10 ^ (parts(1).Length))
+            n = CLng(parts(1))
             Dim numerator, denominator, temp As Long
 
             numerator = n
@@ -310,10 +310,10 @@ Public Class Form1
                 numerator = temp
             End While
 
-            If a(0) = "" OrElse a(0) = "0" Then
+            If parts(0) = "" OrElse parts(0) = "0" Then
                 Return CLng(n / numerator).ToString & "/" & CInt(pow / numerator).ToString
             Else
-                Return a(0) & " " & CLng(n / numerator).ToString & "/" & CLng(pow / numerator).ToString
+                Return parts(0) & " " & CLng(n / numerator).ToString & "/" & CLng(pow / numerator).ToString
             End If
 
         Catch ex As Exception
